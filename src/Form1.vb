@@ -232,6 +232,7 @@ Loopback_catch:
     End Sub
 
     Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        If e.CloseReason = CloseReason.ApplicationExitCall Then Exit Sub
         melnotixReport("User commanded to close the program", "info")
         StopProgram()
     End Sub
