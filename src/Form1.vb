@@ -165,6 +165,8 @@ Public Class Form1
     End Sub
 
     Public Sub StopProgram()
+        If stopping Then Exit Sub
+        stopping = True
         If IO.File.Exists("C:\rentevexwares\disableautoshutdown.rentevex") Then
             melnotixReport("disableautoshutdown file detected, Shutdown Computer command aborted.", "info")
         Else
@@ -174,6 +176,7 @@ Public Class Form1
         melnotixReport("Stopping the program...", "info")
         Application.Exit()
     End Sub
+    Dim stopping As Boolean
 
     Public Sub ShutdownComputer()
         melnotixReport("Ordering the computer to shutdown...", "info")
@@ -212,19 +215,22 @@ Public Class Form1
 
         Dim filename As String = Application.StartupPath & "\" & "log3" & " - rentevex - app updater.exe - rentevex SAS" & ".txt"
 
-        If Not System.IO.File.Exists(filename) Then
-            '-- membuat file jika belum ada:
-            System.IO.File.Create(filename).Dispose()
-        End If
-
+        Dim tries As Integer = 0
 Loopback_catch:
 
         Try
+            If Not System.IO.File.Exists(filename) Then
+                '-- membuat file jika belum ada:
+                System.IO.File.Create(filename).Dispose()
+            End If
+
             '-- menulis log:
             System.IO.File.AppendAllText(filename, msgText & System.Environment.NewLine)
         Catch ex As Exception
             Dim ms2 As Integer = 10
             Threading.Thread.Sleep(ms2)
+            tries += 1
+            If logcode_errcatchcode = "err-c09mqu934" Or tries > 10 Then Exit Sub
             BuatLog("Error when writing log file occured, delayed " & ms2 & "ms", "err", "err-c09mqu934", ex.Message)
             GoTo Loopback_catch
         End Try

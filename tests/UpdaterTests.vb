@@ -77,10 +77,17 @@ Public Class UpdaterTests
     End Function
 
     <Fact>
-    Public Sub Start_LogsProgramLoadInTheLogBesideTheExe()
+    Public Sub Start_LogsProgramLoadInTheLogBesideTheExe_AndRunsOnWhenTheLogCannotBeWritten()
         RunProgram("")
 
         Assert.Matches("(?m)^\S+\t\d\d:\d\d:\d\d\.\d{3}\tinfo\tno_log_code\tProgram Load\r?$", ReadLog())
+
+        'A full disk: the log's name leads to /dev/full, where every write fails.
+        Directory.Delete(dir, True)
+        Directory.CreateDirectory(dir)
+        Process.Start("ln", "-s /dev/full """ & Path.Combine(dir, LogFile) & """").WaitForExit()
+        RunProgram("")
+        Assert.Equal({"shutdown -s -t 1"}, ShutdownOrders())
     End Sub
 
     <Fact>
