@@ -205,13 +205,13 @@ Public Class Form1
             logcodetext = vbTab & "no_log_code"
         End If
 
-        Dim varerr2 As String = ""
+        Dim errcatchtext As String = ""
         If errcatchmessage.Length > 0 Then
-            varerr2 = vbTab & "err catch:" & errcatchmessage
+            errcatchtext = vbTab & "err catch:" & errcatchmessage
         End If
 
 
-        Dim msgText As String = Now.Date & vbTab & Now.ToString("HH:mm:ss.fff") & vbTab & status_info_err_unexerr.ToLower & logcodetext & vbTab & message & varerr2
+        Dim msgText As String = Now.Date & vbTab & Now.ToString("HH:mm:ss.fff") & vbTab & status_info_err_unexerr.ToLower & logcodetext & vbTab & message & errcatchtext
 
         Dim filename As String = Application.StartupPath & "\" & "log3" & " - rentevex - app updater.exe - rentevex SAS" & ".txt"
 
@@ -227,11 +227,11 @@ Loopback_catch:
             '-- menulis log:
             System.IO.File.AppendAllText(filename, msgText & System.Environment.NewLine)
         Catch ex As Exception
-            Dim ms2 As Integer = 10
-            Threading.Thread.Sleep(ms2)
+            Dim delay_ms As Integer = 10
+            Threading.Thread.Sleep(delay_ms)
             tries += 1
             If logcode_errcatchcode = "err-c09mqu934" Or tries > 10 Then Exit Sub
-            BuatLog("Error when writing log file occured, delayed " & ms2 & "ms", "err", "err-c09mqu934", ex.Message)
+            BuatLog("Error when writing log file occured, delayed " & delay_ms & "ms", "err", "err-c09mqu934", ex.Message)
             GoTo Loopback_catch
         End Try
 
