@@ -213,7 +213,7 @@ Public Class Form1
 
         Dim msgText As String = Now.Date & vbTab & Now.ToString("HH:mm:ss.fff") & vbTab & status_info_err_unexerr.ToLower & logcodetext & vbTab & message & errcatchtext
 
-        Dim filename As String = Application.StartupPath & "\" & "log3" & " - rentevex - app updater.exe - rentevex SAS" & ".txt"
+        Dim filename As String = Application.StartupPath & "\log3 - rentevex - app updater.exe - rentevex SAS.txt"
 
         Dim tries As Integer = 0
 Loopback_catch:
